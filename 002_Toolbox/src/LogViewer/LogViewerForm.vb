@@ -101,7 +101,9 @@ Partial Friend Class LogViewerForm
     End Sub
 
     Private Sub cmdSave_Click(sender As System.Object, e As System.EventArgs) Handles cmdSave.Click
-
+        Using dialog As New SaveFileDialog With {.FileName = currentLogs.Title & ".xml", .Filter = "Logs (*.xml)|*.xml"}
+            If dialog.ShowDialog(Me) = DialogResult.OK Then currentLogs.SaveAs(dialog.FileName)
+        End Using
     End Sub
 
     Private Sub Form_Resize(sender As Object, e As EventArgs) Handles Me.Resize

@@ -86,19 +86,32 @@ Public Class LogTexts
     End Sub
 
     ''' <summary>
-    ''' Not implemented atm! Saves log texts as...
+    ''' Saves log texts as an XML file of LogText elements: title, status, headline flag and content.
+    ''' With Append the entries are added to those already in the file.
     ''' </summary>
     ''' <param name="FilePath">FilePath</param>
     Public Sub SaveAs(ByVal FilePath As String, Optional Append As Boolean = False)
-
+        Dim doc As XDocument = <?xml version="1.0" encoding="utf-8"?><LogTexts/>
+        If Append AndAlso IO.File.Exists(FilePath) Then doc = XDocument.Load(FilePath)
+        For i As Integer = 0 To Count() - 1
+            With Item(i)
+                doc.Root.Add(<LogText Title=<%= .Title %> Status=<%= .Status %> Headlined=<%= .Headlined %>><%= .Content %></LogText>)
+            End With
+        Next
+        ' Entitized line breaks come back as written, CR included.
+        Using writer = Xml.XmlWriter.Create(FilePath, New Xml.XmlWriterSettings With {.Indent = True, .NewLineHandling = Xml.NewLineHandling.Entitize})
+            doc.Save(writer)
+        End Using
     End Sub
 
     ''' <summary>
-    ''' Not implemented atm! Open Logtexts from a save
+    ''' Open Logtexts from a save: adds the entries that SaveAs wrote to this LogTexts
     ''' </summary>
     ''' <param name="FilePath">FilePath</param>
     Public Sub OpenFrom(ByVal FilePath As String)
-
+        For Each saved As XElement In XDocument.Load(FilePath).Root.<LogText>
+            Add(saved.@Title, saved.@Status, CBool(saved.@Headlined)).Content = saved.Value
+        Next
     End Sub
 
 End Class

@@ -30,10 +30,10 @@ Public Class ProgressionBarX
     Public Event CancelClick()
     Public Property DisableCancel As Boolean
         Get
-            Return Not frmProgress.GetCancelButton().Visible
+            Return Not frmProgress.cmdCancel.Visible
         End Get
         Set(value As Boolean)
-            frmProgress.GetCancelButton().Visible = Not value
+            frmProgress.cmdCancel.Visible = Not value
         End Set
     End Property
     Sub New(Optional ParentForm As Form = Nothing)
@@ -83,22 +83,22 @@ Public Class ProgressionBarX
     End Property
     Public Property ProgressDescription As String
         Get
-            Return frmProgress.GetMessageText()
+            Return frmProgress.MessageText
         End Get
         Set(ByVal value As String)
-            frmProgress.SetMessage(value)
+            frmProgress.MessageText = value
         End Set
     End Property
     Public Property ProgressValue As Integer
         Get
-            Return frmProgress.GetProgressBar().Value
+            Return frmProgress.ProgressBar.Value
         End Get
         Set(ByVal value As Integer)
             ' Clamped to 0..Maximum, so callers may pass negative or overshooting totals without
             ' the bar rejecting them.
             value = Math.Max(value, 0)
-            value = Math.Min(value, frmProgress.GetProgressBar().Maximum)
-            frmProgress.GetProgressBar().Value = value
+            value = Math.Min(value, frmProgress.ProgressBar.Maximum)
+            frmProgress.ProgressBar.Value = value
         End Set
     End Property
     Dim mTotalSteps As Integer
@@ -113,8 +113,8 @@ Public Class ProgressionBarX
 
         ' Timer counts seconds since midnight. A StartTime of 0 means timing has not started, so
         ' the first call records it. Elapsed time is kept in whole seconds.
-        If StartTime = 0 Then StartTime = Timer
-        _ElapsedTime = Timer - StartTime ' second
+        If StartTime = 0 Then StartTime = DateAndTime.Timer
+        _ElapsedTime = DateAndTime.Timer - StartTime ' second
         Try
             ' The dialog is shown on demand. A failing Show is ignored so the progress update
             ' still goes ahead.
@@ -123,11 +123,11 @@ Public Class ProgressionBarX
         End Try
 
         'Time display
-        frmProgress.GetTimeLabel().Text = TimeToString(_ElapsedTime)
+        frmProgress.lbTime.Text = TimeToString(_ElapsedTime)
 
         'CurrentStep
         If mTotalSteps > 0 AndAlso CurrentStep > 0 Then _
-        frmProgress.GetTimeLabel().Text +=
+        frmProgress.lbTime.Text +=
             TXT.Time_Elapsed.AA & CurrentStep.ToString & TXT.Time_Elapsed.V & mTotalSteps.ToString
         ProgressValue = Percentage
         If Message IsNot Nothing Then

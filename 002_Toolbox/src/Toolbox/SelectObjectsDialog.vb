@@ -52,7 +52,7 @@ Public Class SelectObjectsDialog
 
     Public ReadOnly Property MyListView() As ListView
         Get
-            Return mForm.GetObjectList
+            Return mForm.lvObjects
         End Get
     End Property
 

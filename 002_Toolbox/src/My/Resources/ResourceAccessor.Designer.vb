@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 Imports System
 
-Namespace My.Resources
+Namespace LogViewer
     
     '''<summary>
     '''  A strongly-typed resource class, for looking up localized strings, etc.
