@@ -1,0 +1,8 @@
+#!/bin/sh
+# Builds both parts, the stand-ins and the example, and runs all tests under Mono.
+# Starts an Xvfb display when none is set.
+set -e
+cd "$(dirname "$0")"
+if [ -z "$DISPLAY" ]; then exec xvfb-run -a -s "-screen 0 1280x1024x24" "$0" "$@"; fi
+dotnet build examples/ToolboxExample/ToolboxExample.vbproj
+dotnet test tests/Toolbox.Tests/Toolbox.Tests.vbproj

@@ -1,0 +1,149 @@
+Imports System.ComponentModel
+
+''' <summary>TextboxX, Treeview_Check, ComboBox_Filter, DataGridViewTextAndImageColumn and Icons.</summary>
+Public Class ControlTests
+    Public Sub New()
+        Commons1.Activate(LogTests.Password)
+    End Sub
+
+    <Fact>
+    Public Sub NumbersAreKeptInTagAndShownRounded()
+        Dim box As New TextBox
+        Dim number As New TextboxX(box, GetType(Double), 2)
+        box.Text = "3.14159kg"
+        Assert.Equal(3.14159, box.Tag)
+        Assert.Equal("3.14", box.Text)
+        number.Decimals = 3
+        Assert.Equal("3.142", box.Text)
+        Dim whole As New TextBox
+        Dim counter As New TextboxX(whole, GetType(Integer))
+        whole.Text = "2.5"
+        Assert.Equal(2, whole.Tag)
+        Assert.Equal("2", whole.Text)
+    End Sub
+
+    <Fact>
+    Public Sub PositiveAndNonZeroRefuseValuesWithTheirMessage()
+        Dim box As New TextBox
+        Dim number As New TextboxX(box, GetType(Double))
+        Dim messages As New List(Of String)
+        For Each rule In {(True, True, "0", 1), (False, True, "0", 2), (True, False, "-1", 3)}
+            number.Positive = rule.Item1
+            number.NonZero = rule.Item2
+            box.Text = rule.Item3
+            Dim e As New CancelEventArgs
+            messages.AddRange(Ui.Shown(Sub() Ui.Raise(box, "OnValidating", e)))
+            Assert.True(e.Cancel)
+        Next
+        Assert.Equal({"The value must be positive and not zero.", "The value must not be zero.", "The value must be positive."}, messages)
+        box.Text = "5"
+        Dim valid As New CancelEventArgs
+        Assert.Empty(Ui.Shown(Sub() Ui.Raise(box, "OnValidating", valid)))
+        Assert.False(valid.Cancel)
+    End Sub
+
+    <Fact>
+    Public Sub ScrollToFindStringSelectsTheNextOrPreviousMatch()
+        Dim box As New TextBox With {.Multiline = True, .Text = "ab[--]cd[--]ef"}
+        Dim finder As New TextboxX(box)
+        finder.ScrollToFindString("[--]")
+        Assert.Equal(3, box.SelectionStart)
+        finder.ScrollToFindString("[--]")
+        Assert.Equal(9, box.SelectionStart)
+        Assert.Equal(2, box.SelectionLength)
+        finder.ScrollToFindString("[--]", True)
+        Assert.Equal(3, box.SelectionStart)
+        finder.ScrollToFindString("[--]", True)
+        Assert.Equal(1, box.SelectionStart)
+        finder.ScrollToFindString("missing")
+        Assert.Equal(box.Text.Length, box.SelectionStart)
+    End Sub
+
+    <Fact>
+    Public Sub ChecksCascadeDownAndUncheckingClearsTheAncestors()
+        Dim tree As New TreeView With {.CheckBoxes = True}
+        Dim a As TreeNode = tree.Nodes.Add("a")
+        Dim b As TreeNode = a.Nodes.Add("b")
+        Dim c As TreeNode = b.Nodes.Add("c")
+        Dim d As TreeNode = tree.Nodes.Add("d")
+        Using checks As New Treeview_Check(tree)
+            a.Checked = True
+            Assert.Equal({a, b, c}, Treeview_Check.AllSelectedNodes(tree))
+            c.Checked = False
+            d.Checked = True
+            Assert.Equal({d}, Treeview_Check.AllSelectedNodes(tree))
+            c.Checked = True
+            Assert.False(b.Checked)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheFilterComboAddsEnteredTextOnceAndRaisesChanged()
+        Dim form As New Form
+        Dim ok As New Button
+        Dim combo As New ComboBox
+        form.Controls.AddRange({combo, ok})
+        form.AcceptButton = ok
+        Using filter As New ComboBox_Filter(combo)
+            Dim changed As Integer
+            AddHandler filter.Changed, Sub() changed += 1
+            Ui.Raise(combo, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+            Assert.Equal(1, changed)
+            filter.Text = "abc"
+            filter.Text = "ABC"
+            filter.Text = ""
+            Assert.Equal(4, changed)
+            Assert.Equal({"abc"}, combo.Items.Cast(Of String))
+            Ui.Raise(combo, "OnEnter", EventArgs.Empty)
+            Assert.Null(form.AcceptButton)
+            Ui.Raise(combo, "OnLeave", EventArgs.Empty)
+            Assert.Same(ok, form.AcceptButton)
+        End Using
+        Dim strict As New ComboBox
+        form.Controls.Add(strict)
+        Using filter As New ComboBox_Filter(strict, True)
+            filter.Text = "b"
+            filter.Text = "B"
+            filter.Text = "a"
+            Assert.Equal({"a", "b", "B"}, strict.Items.Cast(Of String))
+        End Using
+    End Sub
+
+    Private Shared Function Filled(ByVal size As Integer, ByVal colour As Color) As Bitmap
+        Dim image As New Bitmap(size, size)
+        Using g As Graphics = Graphics.FromImage(image)
+            g.Clear(colour)
+        End Using
+        Return image
+    End Function
+
+    <Fact>
+    Public Sub ImageCellsPadTheirTextCombineImagesAndPaintThem()
+        Dim grid As New DataGridView With {.Width = 200, .Height = 100, .RowHeadersVisible = False, .ColumnHeadersVisible = False, .AllowUserToAddRows = False}
+        grid.Columns.Add(New DataGridViewTextAndImageColumn())
+        grid.Rows.Add("text")
+        Dim cell As DataGridViewTextAndImageCell = CType(grid.Rows(0).Cells(0), DataGridViewTextAndImageCell)
+        cell.AddImage(Filled(16, Color.Red))
+        Assert.Equal(17, cell.Style.Padding.Left)
+        Dim mark As New Bitmap(16, 16)
+        mark.SetPixel(0, 0, Color.Blue)
+        cell.AddImage(mark)
+        Dim combined As Bitmap = CType(cell.Image, Bitmap)
+        Assert.Equal(Color.Blue.ToArgb(), combined.GetPixel(0, 0).ToArgb())
+        Assert.Equal(Color.Red.ToArgb(), combined.GetPixel(5, 5).ToArgb())
+        Assert.Same(cell.Image, CType(cell.Clone(), DataGridViewTextAndImageCell).Image)
+        Dim shot As New Bitmap(grid.Width, grid.Height)
+        grid.DrawToBitmap(shot, New Rectangle(0, 0, grid.Width, grid.Height))
+        Dim bounds As Rectangle = grid.GetCellDisplayRectangle(0, 0, False)
+        Assert.Equal(Color.Red.ToArgb(), shot.GetPixel(bounds.X + 2 + 5, bounds.Y + bounds.Height \ 2).ToArgb())
+        cell.Image = Nothing
+        Assert.Equal(1, cell.Style.Padding.Left)
+    End Sub
+
+    <Fact>
+    Public Sub EveryIconHasAnImage()
+        For Each name As Icons.IconName In [Enum].GetValues(GetType(Icons.IconName)).Cast(Of Icons.IconName).Concat({CType(99, Icons.IconName)})
+            Assert.NotNull(Icons.GetIcon(name))
+        Next
+    End Sub
+End Class
