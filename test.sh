@@ -6,3 +6,4 @@ cd "$(dirname "$0")"
 if [ -z "$DISPLAY" ]; then exec xvfb-run -a -s "-screen 0 1280x1024x24" "$0" "$@"; fi
 dotnet build examples/ToolboxExample/ToolboxExample.vbproj
 dotnet test tests/Toolbox.Tests/Toolbox.Tests.vbproj
+dotnet test tests/AlviRio.Tests/AlviRio.Tests.vbproj
