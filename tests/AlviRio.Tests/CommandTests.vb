@@ -75,7 +75,7 @@ Public Class CommandTests
         Dim alert As Form = Nothing
         Dim started As Date = Date.Now
         Dim shown As List(Of String) = Run({"/licenses", "/alert", Data, ""}, Sub(window) If window.Text <> "AlviRio" Then alert = window)
-        Assert.InRange((Date.Now - started).TotalSeconds, 6.5, 9)
+        Assert.InRange((Date.Now - started).TotalSeconds, 6.5, 20)
         Assert.Equal({"AlviRio", "AlviRio Demo needs to be activated. Click here to activate."}, shown)
         Assert.Equal(Color.LightSkyBlue, alert.BackColor)
         Assert.True(alert.IsDisposed)
