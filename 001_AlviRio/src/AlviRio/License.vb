@@ -72,9 +72,8 @@ Friend Class License
 
     ''' <summary>Asks the server for a purchased trial of the organisation; a refusal is thrown.</summary>
     Public Shared Sub SetPurchaseTrial(ByVal server As String, ByVal organisation As String, ByVal key As String, ByVal dataPath As String)
-        Dim request As String = organisation
-        Dim answer As String = LicenseServer.Client.Ask(server, request)
-        If answer <> AppInfo.Hash(key, request) Then Throw New InvalidOperationException(answer)
+        Dim answer As String = LicenseServer.Client.Ask(server, organisation)
+        If answer <> AppInfo.Hash(key, organisation) Then Throw New InvalidOperationException(answer)
         LicenseStore.SetValue("PurchasedTrial", organisation & "|" & answer)
     End Sub
 

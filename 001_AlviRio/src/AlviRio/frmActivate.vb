@@ -39,9 +39,9 @@ Friend Class frmActivate
 
     Private Sub cmdActivate_Click(ByVal sender As Object, ByVal e As EventArgs)
         If lvProducts.SelectedIndices.Count = 0 Then Return
-        Dim product As License = Licenses(lvProducts.SelectedIndices(0))
-        lbResult.Text = If(product.EnterActivationKey(txtKey.Text, 0), product.ProductName & " is activated.", product.Message)
         Dim selected As Integer = lvProducts.SelectedIndices(0)
+        Dim product As License = Licenses(selected)
+        lbResult.Text = If(product.EnterActivationKey(txtKey.Text, 0), product.ProductName & " is activated.", product.Message)
         ShowStates()
         lvProducts.Items(selected).Selected = True
     End Sub
