@@ -43,19 +43,25 @@ Public NotInheritable Class DesktopAlert
         Dim bottom As Boolean = position = eAlertPosition.BottomRight OrElse position = eAlertPosition.BottomLeft
         alert.Location = New Point(If(right, area.Right - alert.Width, area.Left), If(bottom, area.Bottom - alert.Height, area.Top))
 
+        ' Disposed rather than closed: while another form is modal under a window manager, Mono ignores Close.
         Dim closer As New Timer With {.Interval = Math.Max(1, autoCloseSeconds) * 1000}
-        AddHandler closer.Tick, Sub() alert.Close()
+        Dim gone As Boolean = False
+        Dim closeAlert As Action = Sub()
+                                       If gone Then Return
+                                       gone = True
+                                       closer.Dispose()
+                                       alert.Dispose()
+                                       RaiseEvent AlertClosed(alert, New AlertClosedEventArgs())
+                                   End Sub
+        AddHandler closer.Tick, Sub() closeAlert()
         Dim clicked As EventHandler = Sub()
                                           If clickAction IsNot Nothing Then clickAction(alertId)
-                                          alert.Close()
+                                          closeAlert()
                                       End Sub
         For Each part As Control In New Control() {alert, picture, message}
             AddHandler part.Click, clicked
         Next
-        AddHandler alert.FormClosed, Sub()
-                                         closer.Dispose()
-                                         RaiseEvent AlertClosed(alert, New AlertClosedEventArgs())
-                                     End Sub
+        AddHandler alert.FormClosed, Sub() closeAlert()
         closer.Start()
         alert.Show()
     End Sub
