@@ -7,7 +7,7 @@ Module Program
     Sub Main(ByVal args As String())
         Commons1.Activate(If(args.Length > 0, args(0), ""))
         Application.EnableVisualStyles()
-        Dim form As New Form With {.Text = "Toolbox example", .Width = 280, .Height = 100}
+        Dim form As New Form With {.Text = "Toolbox example", .Width = 280, .Height = 100, .StartPosition = FormStartPosition.CenterScreen}
         Dim showLog As New Button With {.Text = "Log", .Left = 20, .Top = 15}
         Dim pick As New Button With {.Text = "Select", .Left = 140, .Top = 15}
         AddHandler showLog.Click, Sub()

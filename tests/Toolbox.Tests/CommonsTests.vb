@@ -18,7 +18,7 @@ Public Class CommonsTests
         feetInch = False
         Assert.Equal(12.5, Commons1.ValX(" 12.5 ", feetInch))
         Assert.False(feetInch)
-        Assert.Equal(0.0, Commons1.ValX("2'"))
+        Assert.Equal({60.0, 66.0, 66.0}, {"5'", "5'6", "5'6''"}.Select(Function(length) Commons1.ValX(length)))
     End Sub
 
     <Fact>

@@ -43,18 +43,29 @@ Public Class ControlTests
     End Sub
 
     <Fact>
+    Public Sub ATypedNumberKeepsItsPrecisionInTagAfterLeaving()
+        Dim box As New TextBox
+        Dim number As New TextboxX(box, GetType(Double), 2)
+        Ui.Raise(box, "OnEnter", EventArgs.Empty)
+        box.Text = "12.3456"
+        Ui.Raise(box, "OnLeave", EventArgs.Empty)
+        Ui.Raise(box, "OnValidating", New CancelEventArgs)
+        Assert.Equal(12.3456, box.Tag)
+        Assert.Equal("12.35", box.Text)
+        Ui.Raise(box, "OnEnter", EventArgs.Empty)
+        Assert.Equal("12.3456", box.Text)
+    End Sub
+
+    <Fact>
     Public Sub ScrollToFindStringSelectsTheNextOrPreviousMatch()
-        Dim box As New TextBox With {.Multiline = True, .Text = "ab[--]cd[--]ef"}
+        Dim box As New TextBox With {.Multiline = True, .Text = "a needle" & vbCrLf & "needle b"}
         Dim finder As New TextboxX(box)
-        finder.ScrollToFindString("[--]")
-        Assert.Equal(3, box.SelectionStart)
-        finder.ScrollToFindString("[--]")
-        Assert.Equal(9, box.SelectionStart)
-        Assert.Equal(2, box.SelectionLength)
-        finder.ScrollToFindString("[--]", True)
-        Assert.Equal(3, box.SelectionStart)
-        finder.ScrollToFindString("[--]", True)
-        Assert.Equal(1, box.SelectionStart)
+        Dim found As New List(Of String)
+        For Each previous As Boolean In {False, False, True, True, False}
+            finder.ScrollToFindString("needle", previous)
+            found.Add(box.SelectionStart & ":" & box.SelectedText)
+        Next
+        Assert.Equal({"2:needle", "10:needle", "2:needle", "0:", "2:needle"}, found)
         finder.ScrollToFindString("missing")
         Assert.Equal(box.Text.Length, box.SelectionStart)
     End Sub
@@ -109,6 +120,19 @@ Public Class ControlTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ADisposedFilterLeavesTheComboAlone()
+        Dim form As New Form
+        Dim ok As New Button
+        Dim combo As New ComboBox
+        form.Controls.AddRange({combo, ok})
+        form.AcceptButton = ok
+        Dim filter As New ComboBox_Filter(combo)
+        filter.Dispose()
+        Ui.Raise(combo, "OnEnter", EventArgs.Empty)
+        Assert.Same(ok, form.AcceptButton)
+    End Sub
+
     Private Shared Function Filled(ByVal size As Integer, ByVal colour As Color) As Bitmap
         Dim image As New Bitmap(size, size)
         Using g As Graphics = Graphics.FromImage(image)
@@ -138,6 +162,16 @@ Public Class ControlTests
         Assert.Equal(Color.Red.ToArgb(), shot.GetPixel(bounds.X + 2 + 5, bounds.Y + bounds.Height \ 2).ToArgb())
         cell.Image = Nothing
         Assert.Equal(1, cell.Style.Padding.Left)
+    End Sub
+
+    <Fact>
+    Public Sub EachImageCellKeepsItsOwnPadding()
+        Dim grid As New DataGridView With {.AllowUserToAddRows = False}
+        grid.Columns.Add(New DataGridViewTextAndImageColumn())
+        grid.Rows.Add("red")
+        grid.Rows.Add("plain")
+        CType(grid.Rows(0).Cells(0), DataGridViewTextAndImageCell).Image = Filled(16, Color.Red)
+        Assert.Equal({17, 1}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(row) row.Cells(0).Style.Padding.Left))
     End Sub
 
     <Fact>

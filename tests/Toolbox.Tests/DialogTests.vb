@@ -30,6 +30,17 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub TheStepsOfASessionAddUpToItsTotal()
+        Using bar As New ProgressionBarX()
+            bar.StartNewSession("Copy", Nothing, 7, 10, 0)
+            For i As Integer = 1 To 7
+                bar.NextStepForward()
+            Next
+            Assert.Equal(10, bar.ProgressValue)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ALongerDescriptionGrowsTheForm()
         Using bar As New ProgressionBarX()
             Dim height As Integer = bar.DisplayForm.Height

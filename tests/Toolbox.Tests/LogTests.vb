@@ -79,6 +79,18 @@ Public Class LogTests
     End Sub
 
     <Fact>
+    Public Sub ShowingTheLogsAgainLeavesTheEntriesStatusAsItWas()
+        Dim logs As New LogTexts
+        logs.Add("first", "ok")
+        logs.Add("second", "warn").errorCount = 1
+        Viewer(logs).Close()
+        Dim form As LogViewerForm = Viewer(logs)
+        Assert.Equal("warn, 1 errors", form.lvLogs.Items(1).SubItems(1).Text)
+        Assert.Equal("warn", logs(1).Status)
+        form.Close()
+    End Sub
+
+    <Fact>
     Public Sub AnEmptyFirstColumnHeaderHidesTheHeaders()
         Dim logs As New LogTexts("", "Status")
         logs.Add("one")

@@ -40,19 +40,18 @@ Partial Friend Class LogViewerForm
             For i As Integer = 0 To currentLogs.Count - 1
                 With currentLogs.Item(i)
                     lstitem = lvLogs.Items.Add(.Title)
-
+                    ' The error count is shown in the row only; the entry keeps its own status.
+                    Dim status As String = .Status
                     If .errorCount > 0 Then
-                        If .Status <> Resources2.UiStrings.J() Then
-                            ' This writes into the entry itself, so showing the same entries again
-                            ' appends the error count a second time.
-                            .Status &= Resources2.UiStrings.aA() & .errorCount.ToString() & Resources2.UiStrings.[aS]()
+                        If status <> Resources2.UiStrings.J() Then
+                            status &= Resources2.UiStrings.aA() & .errorCount.ToString() & Resources2.UiStrings.[aS]()
                         Else
-                            .Status = .errorCount.ToString() & Resources2.UiStrings.[aS]()
+                            status = .errorCount.ToString() & Resources2.UiStrings.[aS]()
                         End If
                     End If
 
 
-                    lstitem.SubItems.Add(.Status)
+                    lstitem.SubItems.Add(status)
                     If .Headlined Then
                         lstitem.BackColor = Color.Beige
                         lstitem.Font = New Font(lstitem.Font, FontStyle.Bold)

@@ -85,6 +85,9 @@ Public Class ComboBox_Filter
                 Try
                     RemoveHandler combofilter.SelectedIndexChanged, AddressOf RaiseChangedEventSelection
                     RemoveHandler combofilter.Validated, AddressOf RaiseChangedEvent
+                    RemoveHandler combofilter.KeyPress, AddressOf KeyPress
+                    RemoveHandler combofilter.Enter, AddressOf SetNoAcceptButton
+                    RemoveHandler combofilter.Leave, AddressOf RestoreAcceptButton
                 Catch
                 End Try
                 combofilter = Nothing

@@ -52,7 +52,7 @@ Public Class Commons1
 
             Dim xVal As Double
 
-            If expression Like "*'*" OrElse expression Like "*'*""" OrElse expression Like "*' *" Then
+            If expression Like "*'?*" OrElse expression Like "*'*""" OrElse expression Like "*' *" Then
                 IsFeetInchFormat = True
                 Dim Fe As Integer
                 If expression Like "*'*" Then
@@ -72,9 +72,9 @@ Public Class Commons1
                 End If
 
                 Dim Ip As Integer = I.IndexOf("""")
-                ' With no inch mark, the inch part ends at a second feet mark. If neither is
-                ' found, Substring gets -1 and throws, so the call returns 0.
+                ' With no inch mark, the inch part ends at a second feet mark, else at its end.
                 If Ip < 0 Then Ip = I.IndexOf("'")
+                If Ip < 0 Then Ip = I.Length
 
                 I = I.Substring(0, Ip)
 

@@ -58,8 +58,9 @@ Public Class DataGridViewTextAndImageCell
     End Property
     Public Overrides Function Clone() As Object
         Dim dataGridViewCell As DataGridViewTextAndImageCell = CType(MyBase.Clone(), DataGridViewTextAndImageCell)
-        ' Setting Image on the copy also reapplies the padding. Both cells refer to the same Image
-        ' object.
+        ' The copy gets a Style of its own (Mono's Clone shares the original's), then setting Image
+        ' on it reapplies the padding. Both cells refer to the same Image object.
+        dataGridViewCell.Style = New DataGridViewCellStyle(Me.Style)
         dataGridViewCell.Image = Me.Image
         Return dataGridViewCell
     End Function

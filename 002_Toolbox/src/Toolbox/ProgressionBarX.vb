@@ -161,14 +161,16 @@ Public Class ProgressionBarX
         'Message: present how many units advancing up to message
         CurrentStep += units
         Dim currentvalue As Double
-        ' Requires an earlier StartNewSession with totalSteps > 0. Example: 200 steps over 50
-        ' units adds 0.25 per step, so the bar moves one unit every 4 steps.
-        currentvalue = units / mTotalSteps * mTotalProgressValue
+        ' Requires an earlier StartNewSession with totalSteps > 0. The share is counted in
+        ' 1/totalSteps of a unit, so no fraction is lost and the steps add up to the total.
+        ' Example: 200 steps over 50 units adds 50 per step, so the bar moves one unit every 4 steps.
+        currentvalue = units * mTotalProgressValue
         ProgressVal += currentvalue
         ' Running, with its DoEvents, is called only once at least one whole unit has built up.
-        If ProgressVal >= 1 Then
-            ProgressValue += ProgressVal
-            ProgressVal = 0
+        ' The remainder is kept for the next steps.
+        If ProgressVal >= mTotalSteps Then
+            ProgressValue += ProgressVal \ mTotalSteps
+            ProgressVal = ProgressVal Mod mTotalSteps
             Running(Message, ProgressValue)
         End If
     End Sub

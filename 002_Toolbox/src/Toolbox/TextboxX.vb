@@ -44,21 +44,20 @@ Public Class TextboxX
                 ' InStr is 1-based and returns 0 when nothing is found. The loop keeps the last
                 ' match that starts before the selection.
                 index = InStr(index, mTextBox.Text, findStr)
-                If index >= mTextBox.SelectionStart OrElse index = 0 Then Exit Do
+                If index > mTextBox.SelectionStart OrElse index = 0 Then Exit Do
                 Place = index
                 index += findStr.Count
             Loop
         Else
-            Place = mTextBox.SelectionStart + mTextBox.SelectionLength
-            If Place = 0 Then Place = 1
+            Place = mTextBox.SelectionStart + mTextBox.SelectionLength + 1
             Place = InStr(Place, mTextBox.Text, findStr)
         End If
         If Place > 0 Then
-            mTextBox.Select(Place, findStr.Count - 2)
+            mTextBox.Select(Place - 1, findStr.Count)
             mTextBox.Select()
         Else
             If FindPrevious Then
-                mTextBox.Select(1, 0)
+                mTextBox.Select(0, 0)
             Else
                 mTextBox.Select(mTextBox.Text.Length + 1, 0)
             End If
@@ -105,7 +104,9 @@ Public Class TextboxX
         End Select
     End Sub
     Private Sub mTextBox_Validating(ByVal sender As Object, e As System.ComponentModel.CancelEventArgs) Handles mTextBox.Validating
+        LeavingSaveTag = True
         SaveTag()
+        LeavingSaveTag = False
         ' A Nothing argument means a direct call; only the value is saved, with no range check.
         If e Is Nothing Then Exit Sub
         If DataType Is GetType(String) Then
