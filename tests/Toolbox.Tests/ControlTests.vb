@@ -110,6 +110,8 @@ Public Class ControlTests
             Ui.Raise(combo, "OnLeave", EventArgs.Empty)
             Assert.Same(ok, form.AcceptButton)
         End Using
+        Ui.Raise(combo, "OnEnter", EventArgs.Empty) ' a disposed filter leaves the combo alone
+        Assert.Same(ok, form.AcceptButton)
         Dim strict As New ComboBox
         form.Controls.Add(strict)
         Using filter As New ComboBox_Filter(strict, True)
@@ -118,19 +120,6 @@ Public Class ControlTests
             filter.Text = "a"
             Assert.Equal({"a", "b", "B"}, strict.Items.Cast(Of String))
         End Using
-    End Sub
-
-    <Fact>
-    Public Sub ADisposedFilterLeavesTheComboAlone()
-        Dim form As New Form
-        Dim ok As New Button
-        Dim combo As New ComboBox
-        form.Controls.AddRange({combo, ok})
-        form.AcceptButton = ok
-        Dim filter As New ComboBox_Filter(combo)
-        filter.Dispose()
-        Ui.Raise(combo, "OnEnter", EventArgs.Empty)
-        Assert.Same(ok, form.AcceptButton)
     End Sub
 
     Private Shared Function Filled(ByVal size As Integer, ByVal colour As Color) As Bitmap
