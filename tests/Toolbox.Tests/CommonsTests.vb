@@ -36,6 +36,7 @@ Public Class CommonsTests
         Assert.Equal("1/3""", Commons1.LengthToArchitecture(0.34, True, True, 12))
         Assert.Equal("3/8""", Commons1.LengthToArchitecture(0.34, True, True, 12, no3x:=True))
         Assert.Equal("7""", Commons1.LengthToArchitecture(6.99, True, True, 16))
+        Assert.Equal({"3'", "3'"}, {Commons1.LengthToArchitecture(35.99, True, True, 16), Commons1.LengthToArchitecture(35.7, True, True, 0)})
         Assert.Equal("not a number", Commons1.LengthToArchitecture(Double.NaN))
     End Sub
 

@@ -15,6 +15,21 @@ Public Class ControlTests
         Assert.Equal("3.14", box.Text)
         number.Decimals = 3
         Assert.Equal("3.142", box.Text)
+        Dim current As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            number.Decimals = 2
+            number.Decimals = 3
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = current
+        End Try
+        Assert.Equal(3.14159, box.Tag)
+        Assert.Equal("3.142", box.Text)
+        Dim panel As New Panel
+        Dim form As New Form
+        panel.Controls.Add(box)
+        form.Controls.Add(panel)
+        Assert.Same(form, number.Parent)
         Dim whole As New TextBox
         Dim counter As New TextboxX(whole, GetType(Integer))
         whole.Text = "2.5"

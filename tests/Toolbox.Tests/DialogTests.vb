@@ -152,6 +152,10 @@ Public Class DialogTests
             picker.SelectItem = "y"
             Assert.Equal("y", picker.SelectItem)
         End Using
+        Using picker As SelectObjectsDialog = Dialog()
+            picker.SelectItem = Parts(2)
+            Assert.Same(Parts(2), picker.SelectItem)
+        End Using
     End Sub
 
     <Fact>

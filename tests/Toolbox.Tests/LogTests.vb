@@ -123,7 +123,8 @@ Public Class LogTests
         Dim logs As New LogTexts
         logs.Add("one").AddContent("kept")
         Dim saveShown As Boolean
-        Ui.Shown(Sub() logs.Show("Saving", True),
+        Dim result As DialogResult
+        Ui.Shown(Sub() result = logs.DisplayForm("Saving", True).ShowDialog(),
                  Sub(window)
                      Dim viewer As LogViewerForm = TryCast(window, LogViewerForm)
                      If viewer IsNot Nothing Then
@@ -135,6 +136,7 @@ Public Class LogTests
                      End If
                  End Sub)
         Assert.True(saveShown)
+        Assert.Equal(DialogResult.OK, result)
         Dim back As New LogTexts
         back.OpenFrom(path)
         Assert.Equal("kept" & NL, back(0).Content)

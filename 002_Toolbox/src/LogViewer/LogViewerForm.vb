@@ -101,7 +101,8 @@ Partial Friend Class LogViewerForm
 
     Private Sub cmdSave_Click(sender As System.Object, e As System.EventArgs) Handles cmdSave.Click
         Using dialog As New SaveFileDialog With {.FileName = currentLogs.Title & ".xml", .Filter = "Logs (*.xml)|*.xml"}
-            If dialog.ShowDialog(Me) = DialogResult.OK Then currentLogs.SaveAs(dialog.FileName)
+            ' The designer's Cancel stays when no file was chosen; a save closes the window with OK.
+            If dialog.ShowDialog(Me) = DialogResult.OK Then currentLogs.SaveAs(dialog.FileName) : Me.DialogResult = DialogResult.OK
         End Using
     End Sub
 

@@ -81,7 +81,9 @@ Public Class LogTexts
         ' ShowDialog on that would fail.
         If Commons1.IsActivated = False Then Exit Sub
         If Not Commons1.suppressedUI Then
-            DisplayForm(NewTitle, EnableSaveAs).ShowDialog()
+            Using viewer As Form = DisplayForm(NewTitle, EnableSaveAs)
+                viewer.ShowDialog()
+            End Using
         End If
     End Sub
 

@@ -164,6 +164,8 @@ Public Class Commons1
                     LenS = inch.ToString
                 End If
                 LenS += InchSign
+                ' Inches that rounded to nothing are cleared, so feet alone or "0" are shown.
+                If LenS = InchSign Then inches = 0
 
             ElseIf dval > 0 Then
                 Dim maxden As New List(Of Object)
@@ -281,6 +283,8 @@ Public Class Commons1
             Else
                 LenS += InchSign
             End If
+            ' Inches that rounded up to 12 make one more foot.
+            If inch = 12 AndAlso Not all_In_inches Then ft += 1 : inches = 0
 
         Else ' if StackUp is false then decimal precision 3
             inches = Math.Round(inches, 3)

@@ -86,7 +86,8 @@ Public Class FileSearchClass
     End Sub
     ''' <summary>
     ''' Each call replaces Files and Directories with new lists, so a list taken from an earlier
-    ''' call keeps its old results. An empty mask means every file ("*.*") or every subfolder ("*").
+    ''' call keeps its old results. An empty mask, or semicolons alone, means every file ("*.*") or
+    ''' every subfolder ("*").
     ''' Throws ArgumentException if no directory was given here or before.
     ''' </summary>
     Public Sub Search(Optional ByVal InitalDirectory As DirectoryInfo = Nothing, Optional ByVal FileMask As String = Nothing, Optional ByVal DirectoryMask As String = Nothing, Optional ByVal Recursive As Boolean = True)
@@ -105,14 +106,14 @@ Public Class FileSearchClass
             Throw New ArgumentException("Initial Directory must be set", "InitialDirectory")
         End If
         ' set filemask
-        If IsNothing(FileMask) OrElse FileMask.Length = 0 Then
+        If IsNothing(SplitMask(FileMask)) Then
             _fileMask = New StringCollection()
             _fileMask.Add(alle)
         Else
             _fileMask = SplitMask(FileMask)
         End If
         ' set directory mask
-        If IsNothing(DirectoryMask) OrElse DirectoryMask.Length = 0 Then
+        If IsNothing(SplitMask(DirectoryMask)) Then
             _directoryMask = New StringCollection()
             _directoryMask.Add(alle2)
         Else

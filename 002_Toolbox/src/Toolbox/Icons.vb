@@ -47,7 +47,10 @@ Public Class Icons
                 ' on to the next candidate.
                 Using Stream As Stream = assembly.GetManifestResourceStream(sImgPath)
                     If Stream IsNot Nothing Then
-                        Return Image.FromStream(Stream)
+                        ' A copy, as the image read from a stream needs that stream while it lives.
+                        Using loaded As Image = Image.FromStream(Stream)
+                            Return New Bitmap(loaded)
+                        End Using
                     End If
                 End Using
             Next
@@ -58,7 +61,9 @@ Public Class Icons
             ' empty array is skipped as well.
             If buffer Is Nothing = False AndAlso buffer.Length > 0 Then
                 Using ms As New IO.MemoryStream(buffer)
-                    Return Image.FromStream(ms)
+                    Using loaded As Image = Image.FromStream(ms)
+                        Return New Bitmap(loaded)
+                    End Using
                 End Using
             End If
 

@@ -230,9 +230,15 @@ Public Class SelectObjectsDialog
         End Get
         Set(ByVal value As Object)
             For Each itm As System.Windows.Forms.ListViewItem In MyListView.Items
-                ' Only = is used here, with no identity fallback, and check boxes are left
+                ' Values that = cannot compare are compared by identity. Check boxes are left
                 ' unchanged.
-                If itm.Tag = value Then
+                Dim same As Boolean
+                Try
+                    same = itm.Tag = value
+                Catch ex As Exception
+                    same = itm.Tag Is value
+                End Try
+                If same Then
                     itm.Selected = True
                     Exit Property
                 End If
@@ -250,12 +256,13 @@ Public Class SelectObjectsDialog
 
 
     ''' <summary>
-    ''' Only drops references; the form itself is not disposed here.
+    ''' Disposes the picker form and drops the references.
     ''' </summary>
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
                 mForEachCollection = Nothing
+                mForm.Dispose()
                 mForm = Nothing
             End If
 

@@ -32,7 +32,7 @@ Public Class TextboxX
             If DataType Is GetType(Double) Then
                 ' Text is reset from Tag. TextChanged then reformats it with the new decimals when
                 ' the box is not being edited. Example: Tag 3.14159 with Decimals 2 shows 3.14.
-                mTextBox.Text = mTextBox.Tag
+                mTextBox.Text = Convert.ToString(mTextBox.Tag, Globalization.CultureInfo.InvariantCulture)
             End If
         End Set
     End Property
@@ -67,7 +67,7 @@ Public Class TextboxX
 
     Public ReadOnly Property Parent As Form
         Get
-            Return mTextBox.Parent
+            Return mTextBox.FindForm()
         End Get
     End Property
     Private sIsBeingEdit As Boolean
@@ -76,7 +76,7 @@ Public Class TextboxX
         If mTextBox.Multiline Then Exit Sub
         ' On entry the full-precision value from Tag is shown, so editing does not start from the
         ' rounded text.
-        If DataType IsNot GetType(String) Then mTextBox.Text = mTextBox.Tag
+        If DataType IsNot GetType(String) Then mTextBox.Text = Convert.ToString(mTextBox.Tag, Globalization.CultureInfo.InvariantCulture)
         mTextBox.SelectAll()
     End Sub
     Public ReadOnly Property IsBeingEdit As Boolean
@@ -95,8 +95,9 @@ Public Class TextboxX
             Case GetType(Double)
                 ' Val reads the leading number with "." as separator and gives 0 for non-numeric
                 ' text. Example: "12.5kg" gives 12.5. With 3 decimals, 2.71828 shows as 2.718.
+                ' Numbers are written with "." too, whatever the culture, so Val reads them back.
                 mTextBox.Tag = Val(mTextBox.Text)
-                mTextBox.Text = Math.Round(mTextBox.Tag, mDecimal)
+                mTextBox.Text = Convert.ToString(Math.Round(mTextBox.Tag, mDecimal), Globalization.CultureInfo.InvariantCulture)
             Case GetType(Integer)
                 ' CInt uses banker's rounding, so 2.5 becomes 2 and 3.5 becomes 4.
                 mTextBox.Tag = CInt(Val(mTextBox.Text))
