@@ -102,7 +102,10 @@ Partial Friend Class LogViewerForm
     Private Sub cmdSave_Click(sender As System.Object, e As System.EventArgs) Handles cmdSave.Click
         Using dialog As New SaveFileDialog With {.FileName = currentLogs.Title & ".xml", .Filter = "Logs (*.xml)|*.xml"}
             ' The designer's Cancel stays when no file was chosen; a save closes the window with OK.
-            If dialog.ShowDialog(Me) = DialogResult.OK Then currentLogs.SaveAs(dialog.FileName) : Me.DialogResult = DialogResult.OK
+            If dialog.ShowDialog(Me) = DialogResult.OK Then
+                currentLogs.SaveAs(dialog.FileName)
+                Me.DialogResult = DialogResult.OK
+            End If
         End Using
     End Sub
 

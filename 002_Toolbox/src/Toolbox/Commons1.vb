@@ -164,8 +164,6 @@ Public Class Commons1
                     LenS = inch.ToString
                 End If
                 LenS += InchSign
-                ' Inches that rounded to nothing are cleared, so feet alone or "0" are shown.
-                If LenS = InchSign Then inches = 0
 
             ElseIf dval > 0 Then
                 Dim maxden As New List(Of Object)
@@ -277,14 +275,17 @@ Public Class Commons1
                     ' With no whole inches, the spaces are trimmed so only the fraction shows.
                     LenS = LenS.TrimStart()
                 End If
-                ' A length that rounded to nothing clears inches, so the output below falls back
-                ' to feet only or "0".
-                If LenS = InchSign Then inches = 0
             Else
                 LenS += InchSign
             End If
+            ' A length that rounded to nothing clears inches, so the output below falls back
+            ' to feet only or "0".
+            If LenS = InchSign Then inches = 0
             ' Inches that rounded up to 12 make one more foot.
-            If inch = 12 AndAlso Not all_In_inches Then ft += 1 : inches = 0
+            If inch = 12 AndAlso Not all_In_inches Then
+                ft += 1
+                inches = 0
+            End If
 
         Else ' if StackUp is false then decimal precision 3
             inches = Math.Round(inches, 3)
