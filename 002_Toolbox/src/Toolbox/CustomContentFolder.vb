@@ -1,7 +1,6 @@
 Option Strict On
 Option Explicit On
 Imports System.IO
-Imports SystemHelper
 Imports System.Collections.Generic
 ''' <summary>
 ''' Holds name values and content type for settings
@@ -38,9 +37,9 @@ Public Class CustomContentFolder
     ''' </summary>
     ''' <remarks>Used in SoundFiles und Input- and Output Folder</remarks>
     Public Sub BrowseSettingPath(Description As String, Optional ShowNewFolderButton As Boolean = False)
-        Dim shoes As String = Commons1.OokiiBrowseFolder(SettingPath, "", Description, ShowNewFolderButton)
+        Dim chosenPath As String = Commons1.OokiiBrowseFolder(SettingPath, "", Description, ShowNewFolderButton)
         ' A cancelled dialog returns "", which leaves SettingPath unchanged.
-        If shoes <> "" Then SettingPath = shoes
+        If chosenPath <> "" Then SettingPath = chosenPath
     End Sub
     ''' <summary>
     ''' With SettingPath "C:\Data", GetPath("In", "a.txt") gives "C:\Data\In\a.txt". A rooted part
