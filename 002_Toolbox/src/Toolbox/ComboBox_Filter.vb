@@ -10,7 +10,7 @@ Public Class ComboBox_Filter
     Private combofilter As ComboBox
     Private mCaseSensitive As Boolean
     Private UpdatingText As Boolean
-    Private CancelButton As Control
+    Private FormAcceptButton As Control
 
     Sub New(ByVal combo As ComboBox, Optional ByVal casesensitive As Boolean = False)
         Me.combofilter = combo
@@ -24,7 +24,7 @@ Public Class ComboBox_Filter
         ' does not press it. It is restored on Leave. The combo must already be on a form when
         ' this is constructed.
         With combofilter.FindForm
-            CancelButton = .AcceptButton
+            FormAcceptButton = .AcceptButton
         End With
     End Sub
     Property Text As String
@@ -51,7 +51,7 @@ Public Class ComboBox_Filter
         combofilter.FindForm.AcceptButton = Nothing
     End Sub
     Private Sub RestoreAcceptButton(ByVal sender As Object, ByVal e As EventArgs)
-        combofilter.FindForm.AcceptButton = CancelButton
+        combofilter.FindForm.AcceptButton = FormAcceptButton
     End Sub
     Private Sub RaiseChangedEvent(Optional sender As Object = Nothing, Optional e As EventArgs = Nothing)
         UpdatingText = True
@@ -63,14 +63,14 @@ Public Class ComboBox_Filter
         If Not UpdatingText Then RaiseEvent Changed()
     End Sub
     Private Sub AddToList(ByVal value As String)
-        Dim IS_CI As String
+        Dim upperValue As String
         ' Contains matches exactly. Unless the filter is case sensitive, "abc" is also not added
         ' when "ABC" is already listed.
         If combofilter.Items.Contains(value) Then Exit Sub
         If Not mCaseSensitive Then
-            IS_CI = value.ToUpper
+            upperValue = value.ToUpper
             For Each Item In combofilter.Items
-                If CStr(Item).ToUpper = IS_CI Then Exit Sub
+                If CStr(Item).ToUpper = upperValue Then Exit Sub
             Next
         End If
         combofilter.Items.Add(value)

@@ -7,8 +7,8 @@ Namespace Toolbox
 ''' Results build up in Files and Directories during one search.
 ''' </summary>
 Public Class FileSearchClass
-    Private Const alle As String = "*.*"
-    Private Const alle2 As String = "*"
+    Private Const AllFilesMask As String = "*.*"
+    Private Const AllDirectoriesMask As String = "*"
     Private _initialDirectory As DirectoryInfo
     Private _directoryMask As StringCollection
     Private _fileMask As StringCollection
@@ -108,14 +108,14 @@ Public Class FileSearchClass
         ' set filemask
         If IsNothing(SplitMask(FileMask)) Then
             _fileMask = New StringCollection()
-            _fileMask.Add(alle)
+            _fileMask.Add(AllFilesMask)
         Else
             _fileMask = SplitMask(FileMask)
         End If
         ' set directory mask
         If IsNothing(SplitMask(DirectoryMask)) Then
             _directoryMask = New StringCollection()
-            _directoryMask.Add(alle2)
+            _directoryMask.Add(AllDirectoriesMask)
         Else
             _directoryMask = SplitMask(DirectoryMask)
         End If

@@ -7,13 +7,13 @@ Namespace Toolbox
 ''' is like Message Box the class collects all messages and after all process are finish is shows all together
 ''' </summary>
 Public Class MessageBoxX
-    Private Shared msstitle As String
+    Private Shared mTitle As String
     Public Shared Property Title As String
         Get
-            Return msstitle
+            Return mTitle
         End Get
         Set(value As String)
-            msstitle = value
+            mTitle = value
         End Set
     End Property
     ''' <summary>

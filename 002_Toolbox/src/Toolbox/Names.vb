@@ -53,12 +53,12 @@ End Class
 ''' </summary>
 Friend NotInheritable Class TXT
     Friend NotInheritable Class Time_Elapsed
-        Friend Const AA As String = " - step "
-        Friend Const V As String = " of "
+        Friend Const BeforeStep As String = " - step "
+        Friend Const BeforeTotal As String = " of "
     End Class
-    Friend Const Value_Error_1 As String = "The value must be positive and not zero."
-    Friend Const Value_Error_2 As String = "The value must not be zero."
-    Friend Const Value_Error_3 As String = "The value must be positive."
-    Friend Const Value_Error_4 As String = "The value is not valid."
+    Friend Const Value_Error_PositiveNonZero As String = "The value must be positive and not zero."
+    Friend Const Value_Error_NonZero As String = "The value must not be zero."
+    Friend Const Value_Error_Positive As String = "The value must be positive."
+    Friend Const Value_Error_Invalid As String = "The value is not valid."
 End Class
 End Namespace

@@ -103,7 +103,7 @@ Public Class ProgressionBarX
     End Property
     Dim mTotalSteps As Integer
     Dim mTotalProgressValue As Integer
-    Dim ProgressVal As Double
+    Dim ProgressRemainder As Double
     Dim CurrentStep As Integer = 0
     Overloads Sub Running(Message As String, Percentage As Integer)
         'Display running progress with time
@@ -128,7 +128,7 @@ Public Class ProgressionBarX
         'CurrentStep
         If mTotalSteps > 0 AndAlso CurrentStep > 0 Then _
         frmProgress.lbTime.Text +=
-            TXT.Time_Elapsed.AA & CurrentStep.ToString & TXT.Time_Elapsed.V & mTotalSteps.ToString
+            TXT.Time_Elapsed.BeforeStep & CurrentStep.ToString & TXT.Time_Elapsed.BeforeTotal & mTotalSteps.ToString
         ProgressValue = Percentage
         If Message IsNot Nothing Then
             ProgressDescription = Message
@@ -152,7 +152,7 @@ Public Class ProgressionBarX
         If resetProgressValue >= 0 Then
             ProgressValue = resetProgressValue
         End If
-        ProgressVal = 0
+        ProgressRemainder = 0
         CurrentStep = 0
         Running(Nothing, ProgressValue)
     End Sub
@@ -160,17 +160,15 @@ Public Class ProgressionBarX
         'units: how many units advanced
         'Message: present how many units advancing up to message
         CurrentStep += units
-        Dim currentvalue As Double
         ' Requires an earlier StartNewSession with totalSteps > 0. The share is counted in
         ' 1/totalSteps of a unit, so no fraction is lost and the steps add up to the total.
         ' Example: 200 steps over 50 units adds 50 per step, so the bar moves one unit every 4 steps.
-        currentvalue = units * mTotalProgressValue
-        ProgressVal += currentvalue
+        ProgressRemainder += units * mTotalProgressValue
         ' Running, with its DoEvents, is called only once at least one whole unit has built up.
         ' The remainder is kept for the next steps.
-        If ProgressVal >= mTotalSteps Then
-            ProgressValue += ProgressVal \ mTotalSteps
-            ProgressVal = ProgressVal Mod mTotalSteps
+        If ProgressRemainder >= mTotalSteps Then
+            ProgressValue += ProgressRemainder \ mTotalSteps
+            ProgressRemainder = ProgressRemainder Mod mTotalSteps
             Running(Message, ProgressValue)
         End If
     End Sub

@@ -128,13 +128,13 @@ Public Class TextboxX
 
     Private Sub ValueNotValid()
         If NonZero And Positive Then
-            MsgBox(TXT.Value_Error_1, MsgBoxStyle.OkOnly)
+            MsgBox(TXT.Value_Error_PositiveNonZero, MsgBoxStyle.OkOnly)
         ElseIf NonZero Then
-            MsgBox(TXT.Value_Error_2, MsgBoxStyle.OkOnly)
+            MsgBox(TXT.Value_Error_NonZero, MsgBoxStyle.OkOnly)
         ElseIf Positive Then
-            MsgBox(TXT.Value_Error_3, MsgBoxStyle.OkOnly)
+            MsgBox(TXT.Value_Error_Positive, MsgBoxStyle.OkOnly)
         Else
-            MsgBox(TXT.Value_Error_4, MsgBoxStyle.OkOnly)
+            MsgBox(TXT.Value_Error_Invalid, MsgBoxStyle.OkOnly)
         End If
         mTextBox.SelectAll()
     End Sub

@@ -31,17 +31,15 @@ Public Class Treeview_Check
         AddHandler mTreeView.AfterCheck, AddressOf TreeView_After_Check
     End Sub
 
-    Dim sExit As Boolean
+    Dim UpdatingChecks As Boolean
 
     Private Sub TreeView_After_Check(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
         ' Setting Checked below raises AfterCheck again. The flag makes the whole cascade run
         ' once, from the node the user changed.
-        If sExit Then Exit Sub
-        Dim t As TreeNode
-        sExit = True
-        t = e.Node
-        treeview_Check_Subs(t)
-        sExit = False
+        If UpdatingChecks Then Exit Sub
+        UpdatingChecks = True
+        treeview_Check_Subs(e.Node)
+        UpdatingChecks = False
     End Sub
     Private Sub treeview_Check_Subs(ByVal pParentNode As TreeNode)
         For Each lNode As TreeNode In pParentNode.Nodes
