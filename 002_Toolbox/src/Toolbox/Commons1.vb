@@ -132,7 +132,7 @@ Public Class Commons1
         ft = 0 : inches = 0
 
         Dim LenS As String = ""
-        Dim FnSuffix As String = ""
+        Dim result As String = ""
 
         Dim showAsMinus As Boolean
 
@@ -166,7 +166,7 @@ Public Class Commons1
                 LenS += InchSign
 
             ElseIf dval > 0 Then
-                Dim maxden As New List(Of Object)
+                Dim allowedFractions As New List(Of Object)
 
                 ' The table starts at 0/1 and ends at 1/1. Every fraction between 0 and 1
                 ' therefore falls between two kept entries, whatever precision filters out.
@@ -178,22 +178,22 @@ Public Class Commons1
                                                {17, 32}, {19, 32}, {21, 32}, {23, 32}, {25, 32}, {27, 32}, {29, 32}, {31, 32},
                                                {1, 1}}
 
-                Dim xsup, xsdn As Integer
+                Dim tableNumerator, tableDenominator As Integer
                 For i As Integer = 0 To fractions.GetLength(0) - 1
-                    xsup = fractions(i, 0)
-                    xsdn = fractions(i, 1)
+                    tableNumerator = fractions(i, 0)
+                    tableDenominator = fractions(i, 1)
                     'precision corresponds to the denominator max for the drawing
                     'The items in maxden should therefore not have denominators larger than precision
-                    If xsdn <= precision Then
+                    If tableDenominator <= precision Then
                         ' if no3x, skip denominators that have 3 as a factor
-                        If Not no3x OrElse xsdn Mod 3 <> 0 Then
-                            maxden.Add({xsup, xsdn})
+                        If Not no3x OrElse tableDenominator Mod 3 <> 0 Then
+                            allowedFractions.Add({tableNumerator, tableDenominator})
                         End If
                     End If
                 Next
 
                 ' Hook a comparison into the sort.
-                maxden.Sort(Function(fracA, fracB)
+                allowedFractions.Sort(Function(fracA, fracB)
                                 'fracA(0) = numerator
                                 'fracA(1) = denominator
                                 Dim xNum, xDen, yNum, yDen As Integer
@@ -214,47 +214,47 @@ Public Class Commons1
                                 End If
                             End Function)
 
-                Dim NoUpgo, NoDnGo As Integer
-                NoUpgo = 0
-                NoDnGo = 0
+                Dim roundedNumerator, roundedDenominator As Integer
+                roundedNumerator = 0
+                roundedDenominator = 0
 
 
-                ' The list is walked as adjacent pairs. xx is declared without an initializer
+                ' The list is walked as adjacent pairs. nextIndex is declared without an initializer
                 ' inside the loop, so in VB it keeps its value between passes and always indexes
-                ' the item after Fnd.
-                For Each Fnd In maxden
-                    Dim xx As Integer
-                    xx += 1
-                    If xx = maxden.Count Then Exit For
+                ' the item after thisFraction.
+                For Each thisFraction In allowedFractions
+                    Dim nextIndex As Integer
+                    nextIndex += 1
+                    If nextIndex = allowedFractions.Count Then Exit For
 
-                    Dim upGo, dnGo As Double
-                    Dim nxtFnd = maxden.Item(xx)
+                    Dim lowerValue, upperValue As Double
+                    Dim nextFraction = allowedFractions.Item(nextIndex)
 
-                    Dim upper As Integer = Fnd(0) 'first item
-                    Dim lower As Integer = Fnd(1) 'second item
+                    Dim numerator As Integer = thisFraction(0) 'first item
+                    Dim denominator As Integer = thisFraction(1) 'second item
 
                     'find values for 2x
-                    Dim NxtUpper As Integer = nxtFnd(0) 'first item
-                    Dim NxtLower As Integer = nxtFnd(1) 'second item
+                    Dim nextNumerator As Integer = nextFraction(0) 'first item
+                    Dim nextDenominator As Integer = nextFraction(1) 'second item
 
-                    upGo = upper / lower
-                    dnGo = NxtUpper / NxtLower
+                    lowerValue = numerator / denominator
+                    upperValue = nextNumerator / nextDenominator
 
                     ' The first neighbour above dval decides. dval snaps to whichever of the pair
                     ' is nearer, and a tie goes to the lower one. With precision 16, 0.3 lies
                     ' between 1/4 and 5/16, so it becomes 5/16.
-                    If dval < dnGo Then
-                        If dval - upGo > dnGo - dval Then
+                    If dval < upperValue Then
+                        If dval - lowerValue > upperValue - dval Then
                             'closer to next
-                            dval = dnGo
-                            NoUpgo = NxtUpper
-                            NoDnGo = NxtLower
+                            dval = upperValue
+                            roundedNumerator = nextNumerator
+                            roundedDenominator = nextDenominator
                             Exit For
                         Else
                             'closer to found
-                            dval = upGo
-                            NoUpgo = upper
-                            NoDnGo = lower
+                            dval = lowerValue
+                            roundedNumerator = numerator
+                            roundedDenominator = denominator
                             Exit For
                         End If
                     End If
@@ -268,7 +268,7 @@ Public Class Commons1
                     LenS = inch.ToString + InchSign
                 Else
                     'reduced
-                    LenS += " " + IIf(NoFormat, "", " ") + NoUpgo.ToString + Slash + NoDnGo.ToString + InchSign
+                    LenS += " " + IIf(NoFormat, "", " ") + roundedNumerator.ToString + Slash + roundedDenominator.ToString + InchSign
                 End If
                 'remove leading " "
                 If inch = 0 Then
@@ -297,26 +297,26 @@ Public Class Commons1
         ' without a sign.
         If ft > 0 Then
             If inches > 0 Then
-                FnSuffix = IIf(showAsMinus, "-", "") + ft.ToString + ftSign + LenS
+                result = IIf(showAsMinus, "-", "") + ft.ToString + ftSign + LenS
             Else
-                FnSuffix = IIf(showAsMinus, "-", "") + ft.ToString + FeetSign
+                result = IIf(showAsMinus, "-", "") + ft.ToString + FeetSign
             End If
 
         ElseIf inches > 0 Then
-            FnSuffix = IIf(showAsMinus, "-", "") + LenS
+            result = IIf(showAsMinus, "-", "") + LenS
 
         Else
-            FnSuffix = "0"
+            result = "0"
         End If
 
         If StackUp Then
             If NoFormat Then
-                Return FnSuffix
+                Return result
             End If
             ' Only StackUp output with formatting gets line_Feed in front.
-            Return line_Feed + FnSuffix
+            Return line_Feed + result
         Else
-            Return FnSuffix
+            Return result
         End If
 
     End Function
@@ -374,14 +374,12 @@ Public Class Commons1
 
     Public Shared Function CombineImage(ByVal Image1 As Drawing.Image, ByVal Image2 As Drawing.Image) As Drawing.Image
         If IsActivated = False Then Return Nothing
-        Dim bmImage1 As New Bitmap(Image1.Width, Image1.Height) 'ImageToCombineWitH
-        Dim bmImage2 As New Bitmap(Image2.Width, Image2.Height) 'filler Image
         ' Image1 must be a Bitmap. It is drawn on in place and returned, not copied.
-        bmImage1 = Image1
-        bmImage2 = Image2
+        Dim bmImage1 As Bitmap = Image1 'ImageToCombineWitH
+        Dim bmImage2 As Bitmap = Image2 'filler Image
         Dim iw, ih As Integer 'Loop variable for height and width
 
-        Dim clp1, clp2 As Color
+        Dim clp2 As Color
         For iw = 0 To Image1.Width - 1
             Try
                 clp2 = bmImage2.GetPixel(iw, 0) 'check the row 0 pixel to see width of filler Image if error then out of bounds of the filler Image
@@ -425,7 +423,7 @@ Public Class Commons1
         Dim Hr As Integer = 0
         Dim min As Integer = 0
 
-        Dim SnglArray As String = ""
+        Dim result As String = ""
 
         ' 3725 gives 1 hour, 2 minutes and 5 seconds, shown as 1:2'5". Minutes are not padded, and
         ' under a minute only seconds show.
@@ -434,16 +432,16 @@ Public Class Commons1
         S -= Hr * 3600 'remove hour time
         min = S \ 60 ' find minutes
         S -= min * 60 ' remove minute time
-        SnglArray = CStr(S) + """"
+        result = CStr(S) + """"
 
         If Hr > 0 Then
-            SnglArray = CStr(Hr) + ":" + CStr(min) + "'" + SnglArray
+            result = CStr(Hr) + ":" + CStr(min) + "'" + result
         ElseIf min > 0 Then
-            SnglArray = CStr(min) + "'" + SnglArray
+            result = CStr(min) + "'" + result
 
         End If
 
-        Return SnglArray
+        Return result
 
     End Function
 

@@ -12,8 +12,7 @@ Public Class DataGridViewTextAndImageColumn
     End Sub
 
     Public Overrides Function Clone() As Object
-        Dim dataGridViewColumn As DataGridViewTextAndImageColumn = CType(MyBase.Clone(), DataGridViewTextAndImageColumn)
-        Return dataGridViewColumn
+        Return MyBase.Clone()
     End Function
     Private ReadOnly Property ValueCell() As Object
         Get
@@ -48,7 +47,6 @@ Public Class DataGridViewTextAndImageCell
             If IsNothing(imageValue) Then
                 Style.Padding = New Padding(1, 1, 1, 1)
             Else
-                Dim p As Padding = Style.Padding
                 ' Left padding is widened by the image width so the text starts after the image.
                 ' Example: a 16 px image gives a left padding of 17. Any other padding is reset to
                 ' 1.
