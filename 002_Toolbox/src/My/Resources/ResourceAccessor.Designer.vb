@@ -48,7 +48,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes01() As Byte()
+        Friend ReadOnly Property about_144x144() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("about_144x144", resourceCulture)
                 Return CType(obj,Byte())
@@ -58,7 +58,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes02() As Byte()
+        Friend ReadOnly Property add_24x24() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("add_24x24", resourceCulture)
                 Return CType(obj,Byte())
@@ -68,7 +68,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes03() As Byte()
+        Friend ReadOnly Property checkmarkred_24x24() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("checkmarkred_24x24", resourceCulture)
                 Return CType(obj,Byte())
@@ -78,7 +78,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes04() As Byte()
+        Friend ReadOnly Property checkmarkwhite_24x24() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("checkmarkwhite_24x24", resourceCulture)
                 Return CType(obj,Byte())
@@ -88,7 +88,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes05() As Byte()
+        Friend ReadOnly Property cross_16x16() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("cross_16x16", resourceCulture)
                 Return CType(obj,Byte())
@@ -98,7 +98,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes06() As Byte()
+        Friend ReadOnly Property crossred_24x24() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("crossred_24x24", resourceCulture)
                 Return CType(obj,Byte())
@@ -108,7 +108,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes07() As Byte()
+        Friend ReadOnly Property crosswhite_24x24() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("crosswhite_24x24", resourceCulture)
                 Return CType(obj,Byte())
@@ -118,7 +118,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes08() As Byte()
+        Friend ReadOnly Property delete_24x24() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("delete_24x24", resourceCulture)
                 Return CType(obj,Byte())
@@ -128,7 +128,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes09() As Byte()
+        Friend ReadOnly Property down_24x24() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("down_24x24", resourceCulture)
                 Return CType(obj,Byte())
@@ -138,7 +138,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes10() As Byte()
+        Friend ReadOnly Property notepad_24x24() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("notepad_24x24", resourceCulture)
                 Return CType(obj,Byte())
@@ -148,7 +148,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes11() As Byte()
+        Friend ReadOnly Property questionGrey_16x16() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("questionGrey_16x16", resourceCulture)
                 Return CType(obj,Byte())
@@ -158,7 +158,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes12() As Byte()
+        Friend ReadOnly Property ReportTemplate_Site() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("ReportTemplate_Site", resourceCulture)
                 Return CType(obj,Byte())
@@ -168,7 +168,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes13() As Byte()
+        Friend ReadOnly Property save_24x24() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("save_24x24", resourceCulture)
                 Return CType(obj,Byte())
@@ -178,7 +178,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes14() As Byte()
+        Friend ReadOnly Property update_24x24() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("update_24x24", resourceCulture)
                 Return CType(obj,Byte())
@@ -188,7 +188,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes15() As Byte()
+        Friend ReadOnly Property up_24x24() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("up_24x24", resourceCulture)
                 Return CType(obj,Byte())
@@ -198,7 +198,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes16() As Byte()
+        Friend ReadOnly Property verified_24x24() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("verified_24x24", resourceCulture)
                 Return CType(obj,Byte())
@@ -208,7 +208,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes17() As Byte()
+        Friend ReadOnly Property Resource17() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("Resource17", resourceCulture)
                 Return CType(obj,Byte())
@@ -218,7 +218,7 @@ Namespace LogViewer
         '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
-        Friend ReadOnly Property ReadResourceBytes18() As Byte()
+        Friend ReadOnly Property Resource18() As Byte()
             Get
                 Dim obj As Object = Manager.GetObject("Resource18", resourceCulture)
                 Return CType(obj,Byte())
