@@ -5,16 +5,16 @@ Imports App.Resources
 Namespace AlviRio
 Public Class frmInvisible
     Private Sub frmInvisible_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Dim managerpId As Long = 0
+        Dim alertId As Long = 0
         AddHandler DesktopAlert.AlertClosed, AddressOf DesktopAlert_AlertClosed
         Dim img As Bitmap = New Bitmap(License.Logo, New Size(64, 64))
         If Message = StringTable.GetString22() Then
             Message = String.Format(StringTable.GetString91(), AppInfo.GetAppName())
         End If
         If AppInfo.SupportUser Is Nothing Then
-            DesktopAlert.Show(Message, img, CType(7, eDesktopAlertColor), CType(2, eAlertPosition), 7, managerpId, AddressOf OnClickAction)
+            DesktopAlert.Show(Message, img, CType(7, eDesktopAlertColor), eAlertPosition.BottomRight, 7, alertId, AddressOf OnClickAction)
         Else
-            DesktopAlert.Show(Message, img, eDesktopAlertColor.Default, CType(2, eAlertPosition), 7, managerpId, AddressOf OnClickAction)
+            DesktopAlert.Show(Message, img, eDesktopAlertColor.Default, eAlertPosition.BottomRight, 7, alertId, AddressOf OnClickAction)
         End If
         Me.StartPosition = FormStartPosition.Manual
         Dim minX As Integer? = Nothing
@@ -35,7 +35,7 @@ Public Class frmInvisible
         Me.Hide()
     End Sub
 
-    Private Sub OnClickAction(manager As Long)
+    Private Sub OnClickAction(alertId As Long)
         Clicked = True
         Me.Hide()
     End Sub

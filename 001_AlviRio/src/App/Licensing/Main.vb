@@ -357,9 +357,9 @@ Class LicenseActions
 
     Friend Shared Sub ShowAlertThenActivate(ByVal Message As String, Optional ByVal _OverrideProduct As String = Nothing)
 
-        Dim aa As New AlviRio.frmInvisible With {.Message = Message}
-        aa.ShowDialog()
-        If aa.Clicked Then
+        Dim alert As New AlviRio.frmInvisible With {.Message = Message}
+        alert.ShowDialog()
+        If alert.Clicked Then
             AlviRio.License.TemporaryNoNotification = True
             If _OverrideProduct = Nothing Then
                 ActivateLicenses(True)
