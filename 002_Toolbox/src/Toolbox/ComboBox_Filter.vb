@@ -35,7 +35,7 @@ Public Class ComboBox_Filter
             ' UpdatingText stops the item change from raising Changed through
             ' SelectedIndexChanged. Changed is then raised once, explicitly.
             UpdatingText = True
-            If value <> ComVal Then AddToList(value)
+            If value <> NoFilterText Then AddToList(value)
             combofilter.Text = value
             UpdatingText = False
             RaiseChangedEventSelection(Me, Nothing)
@@ -55,7 +55,7 @@ Public Class ComboBox_Filter
     End Sub
     Private Sub RaiseChangedEvent(Optional sender As Object = Nothing, Optional e As EventArgs = Nothing)
         UpdatingText = True
-        If combofilter.Text <> ComVal Then AddToList(combofilter.Text)
+        If combofilter.Text <> NoFilterText Then AddToList(combofilter.Text)
         UpdatingText = False
         RaiseEvent Changed()
     End Sub

@@ -21,7 +21,7 @@ Public Module Names
     Friend Const Slash As String = "/"
     Friend Const line_Feed As String = vbLf
 
-    Friend Const ComVal As String = ""
+    Friend Const NoFilterText As String = ""
 End Module
 
 ''' <summary>
