@@ -183,7 +183,7 @@ Public Class Commons1
                     tableNumerator = fractions(i, 0)
                     tableDenominator = fractions(i, 1)
                     'precision corresponds to the denominator max for the drawing
-                    'The items in maxden should therefore not have denominators larger than precision
+                    'The items in allowedFractions should therefore not have denominators larger than precision
                     If tableDenominator <= precision Then
                         ' if no3x, skip denominators that have 3 as a factor
                         If Not no3x OrElse tableDenominator Mod 3 <> 0 Then
